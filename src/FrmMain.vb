@@ -133,7 +133,7 @@ Public Class FrmMain
         End If
 
         ImageJour(JourEnCours)
-        GFXMain.DrawImage(ImJour, Screen.PrimaryScreen.WorkingArea.Width / 2 - ImJour.Width / 2, Im0.Height + 10)
+        GFXMain.DrawImage(ImJour, CInt(Screen.PrimaryScreen.WorkingArea.Width / 2 - ImJour.Width / 2), Im0.Height + 10)
 
         Dim FontTheme As New Font("Microsoft Sans Serif", 8, FontStyle.Bold)
         Dim BrushTheme As New SolidBrush(Color.Black)
@@ -223,7 +223,7 @@ Public Class FrmMain
         TimeAff(3) = ":"
         TimeAff(4) = Format(Now.Second, "00")
         ImageHeure(String.Concat(TimeAff))
-        GFXMain.DrawImage(ImHeure, Screen.PrimaryScreen.WorkingArea.Width / 2 - ImHeure.Width / 2, 5)
+        GFXMain.DrawImage(ImHeure, CInt(Screen.PrimaryScreen.WorkingArea.Width / 2 - ImHeure.Width / 2), 5)
 
         ' The dot blinks while TimeTempoActif is set. Testing Clignotant as well gives one extra
         ' tick after the tempo ends, so a dot left visible gets erased.
