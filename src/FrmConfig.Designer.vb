@@ -48,7 +48,7 @@ Partial Class FrmConfig
         '
         Me.Button1.Location = New System.Drawing.Point(5, 42)
         Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(99, 21)
+        Me.Button1.Size = New System.Drawing.Size(99, 23)
         Me.Button1.TabIndex = 1
         Me.Button1.Text = "Ok Tempo"
         '
@@ -201,7 +201,7 @@ Partial Class FrmConfig
         '
         Me.ButtonAnnuleTempo.Location = New System.Drawing.Point(110, 42)
         Me.ButtonAnnuleTempo.Name = "ButtonAnnuleTempo"
-        Me.ButtonAnnuleTempo.Size = New System.Drawing.Size(106, 21)
+        Me.ButtonAnnuleTempo.Size = New System.Drawing.Size(106, 23)
         Me.ButtonAnnuleTempo.TabIndex = 3
         Me.ButtonAnnuleTempo.Text = "Annule Tempo"
         '

@@ -55,6 +55,7 @@ Public Class FrmMain
         Charge = True
     End Sub
     Private Sub FrmMain_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        RemoveHandler MyBase.Closing, AddressOf FrmMain_Closing
         EndProg()
     End Sub
     Private Sub FrmMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint

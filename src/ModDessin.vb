@@ -63,92 +63,92 @@ Module ModDessin
         '************************************
         'Chiffres
         If File.Exists(AppPath & "\Skins\Im0.png") Then
-            Im0 = New Bitmap(AppPath & "\Skins\Im0.png")
+            Im0 = New Bitmap(File.OpenRead(AppPath & "\Skins\Im0.png"))
         End If
         If File.Exists(AppPath & "\Skins\Im1.png") Then
-            Im1 = New Bitmap(AppPath & "\Skins\Im1.png")
+            Im1 = New Bitmap(File.OpenRead(AppPath & "\Skins\Im1.png"))
         End If
         If File.Exists(AppPath & "\Skins\Im2.png") Then
-            Im2 = New Bitmap(AppPath & "\Skins\Im2.png")
+            Im2 = New Bitmap(File.OpenRead(AppPath & "\Skins\Im2.png"))
         End If
         If File.Exists(AppPath & "\Skins\Im3.png") Then
-            Im3 = New Bitmap(AppPath & "\Skins\Im3.png")
+            Im3 = New Bitmap(File.OpenRead(AppPath & "\Skins\Im3.png"))
         End If
         If File.Exists(AppPath & "\Skins\Im4.png") Then
-            Im4 = New Bitmap(AppPath & "\Skins\Im4.png")
+            Im4 = New Bitmap(File.OpenRead(AppPath & "\Skins\Im4.png"))
         End If
         If File.Exists(AppPath & "\Skins\Im5.png") Then
-            Im5 = New Bitmap(AppPath & "\Skins\Im5.png")
+            Im5 = New Bitmap(File.OpenRead(AppPath & "\Skins\Im5.png"))
         End If
         If File.Exists(AppPath & "\Skins\Im6.png") Then
-            Im6 = New Bitmap(AppPath & "\Skins\Im6.png")
+            Im6 = New Bitmap(File.OpenRead(AppPath & "\Skins\Im6.png"))
         End If
         If File.Exists(AppPath & "\Skins\Im7.png") Then
-            Im7 = New Bitmap(AppPath & "\Skins\Im7.png")
+            Im7 = New Bitmap(File.OpenRead(AppPath & "\Skins\Im7.png"))
         End If
         If File.Exists(AppPath & "\Skins\Im8.png") Then
-            Im8 = New Bitmap(AppPath & "\Skins\Im8.png")
+            Im8 = New Bitmap(File.OpenRead(AppPath & "\Skins\Im8.png"))
         End If
         If File.Exists(AppPath & "\Skins\Im9.png") Then
-            Im9 = New Bitmap(AppPath & "\Skins\Im9.png")
+            Im9 = New Bitmap(File.OpenRead(AppPath & "\Skins\Im9.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImH.png") Then
-            ImH = New Bitmap(AppPath & "\Skins\ImH.png")
+            ImH = New Bitmap(File.OpenRead(AppPath & "\Skins\ImH.png"))
         End If
         'Icones
         If File.Exists(AppPath & "\Skins\ImBT32.png") Then
-            ImBT32 = New Bitmap(AppPath & "\Skins\ImBT32.png")
+            ImBT32 = New Bitmap(File.OpenRead(AppPath & "\Skins\ImBT32.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImBT32Off.png") Then
-            ImBT32Off = New Bitmap(AppPath & "\Skins\ImBT32Off.png")
+            ImBT32Off = New Bitmap(File.OpenRead(AppPath & "\Skins\ImBT32Off.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImBT32Dec.png") Then
-            ImBT32Dec = New Bitmap(AppPath & "\Skins\ImBT32Dec.png")
+            ImBT32Dec = New Bitmap(File.OpenRead(AppPath & "\Skins\ImBT32Dec.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImPhone32.png") Then
-            ImPhone32 = New Bitmap(AppPath & "\Skins\ImPhone32.png")
+            ImPhone32 = New Bitmap(File.OpenRead(AppPath & "\Skins\ImPhone32.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImPhone32Off.png") Then
-            ImPhone32Off = New Bitmap(AppPath & "\Skins\ImPhone32Off.png")
+            ImPhone32Off = New Bitmap(File.OpenRead(AppPath & "\Skins\ImPhone32Off.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImSound32.png") Then
-            ImSound32 = New Bitmap(AppPath & "\Skins\ImSound32.png")
+            ImSound32 = New Bitmap(File.OpenRead(AppPath & "\Skins\ImSound32.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImSound32Off.png") Then
-            ImSound32Off = New Bitmap(AppPath & "\Skins\ImSound32Off.png")
+            ImSound32Off = New Bitmap(File.OpenRead(AppPath & "\Skins\ImSound32Off.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImSound32Vib.png") Then
-            ImSound32Vib = New Bitmap(AppPath & "\Skins\ImSound32Vib.png")
+            ImSound32Vib = New Bitmap(File.OpenRead(AppPath & "\Skins\ImSound32Vib.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImWifi32.png") Then
-            ImWiFi32 = New Bitmap(AppPath & "\Skins\ImWifi32.png")
+            ImWiFi32 = New Bitmap(File.OpenRead(AppPath & "\Skins\ImWifi32.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImWifi32Off.png") Then
-            ImWiFi32Off = New Bitmap(AppPath & "\Skins\ImWifi32Off.png")
+            ImWiFi32Off = New Bitmap(File.OpenRead(AppPath & "\Skins\ImWifi32Off.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImDayFr.png") Then
-            ImDayFr = New Bitmap(AppPath & "\Skins\ImDayFr.png")
+            ImDayFr = New Bitmap(File.OpenRead(AppPath & "\Skins\ImDayFr.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImDayUs.png") Then
-            ImDayUs = New Bitmap(AppPath & "\Skins\ImDayUs.png")
+            ImDayUs = New Bitmap(File.OpenRead(AppPath & "\Skins\ImDayUs.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImDayUs.png") Then
-            ImWiFi32Off = New Bitmap(AppPath & "\Skins\ImWifi32Off.png")
+            ImWiFi32Off = New Bitmap(File.OpenRead(AppPath & "\Skins\ImWifi32Off.png"))
         End If
         'fleches
         If File.Exists(AppPath & "\Skins\ImArrowL.png") Then
-            ImArrowL = New Bitmap(AppPath & "\Skins\ImArrowL.png")
+            ImArrowL = New Bitmap(File.OpenRead(AppPath & "\Skins\ImArrowL.png"))
         End If
         If File.Exists(AppPath & "\Skins\ImArrowR.png") Then
-            ImArrowR = New Bitmap(AppPath & "\Skins\ImArrowR.png")
+            ImArrowR = New Bitmap(File.OpenRead(AppPath & "\Skins\ImArrowR.png"))
         End If
         ' Bouton Config
         If File.Exists(AppPath & "\Skins\ImConfig.png") Then
-            ImConfig = New Bitmap(AppPath & "\Skins\ImConfig.png")
+            ImConfig = New Bitmap(File.OpenRead(AppPath & "\Skins\ImConfig.png"))
         End If
         'Image pour remplacer image de l'event non-active
         If File.Exists(AppPath & "\Skins\ImOff.png") Then
-            ImOff = New Bitmap(AppPath & "\Skins\ImOff.png")
+            ImOff = New Bitmap(File.OpenRead(AppPath & "\Skins\ImOff.png"))
         End If
         ' These three images come from the assembly, not the Skins folder, so they stay the same
         ' whatever skin is installed. The resource names must match the embedded names exactly.

@@ -2,7 +2,7 @@ Module ModMain
     ''' <summary>
     ''' All program and log paths are built from this directory.
     ''' </summary>
-    Public AppPath As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+    Public AppPath As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
     Public Version As String = "WirelessTime V 2.0.0"
 
     ''' <summary>
