@@ -8,4 +8,4 @@ reg=$(mktemp -d)
 cp -r stubs/registry/. "$reg"
 export MONO_IOMAP=all MONO_REGISTRY_PATH="$reg"
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-xvfb-run -a -s "-screen 0 240x320x24" mono "$runner" tests/bin/Debug/net48/WirelessTime.Tests.dll -noshadow -parallel none "$@"
+timeout 900 xvfb-run -a -s "-screen 0 240x320x24" mono "$runner" tests/bin/Debug/net48/WirelessTime.Tests.dll -noshadow -parallel none "$@"

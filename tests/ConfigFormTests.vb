@@ -118,7 +118,6 @@ Public Class ConfigFormTests
         Assert.Equal(1, LangueEnCours)
         ImageJour(2)
         Assert.Equal(ImDayUs.GetPixel(0, 0), ImJour.GetPixel(0, 0))
-        Form.Hide()
         Assert.Contains("No New Event", Message(Main))
         Form.RadioButtonFrench.Checked = True
         Assert.Equal("Annule Tempo", Form.ButtonAnnuleTempo.Text)

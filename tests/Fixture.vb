@@ -9,7 +9,14 @@ Imports System.Reflection
 Friend Module Fixture
     Const Prive As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
 
+    Private Guet As EventHandler
+
     Sub FreshStart()
+        ' What a failed test left open would catch the next test's dialogs.
+        RemoveHandler Application.Idle, Guet
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Dispose()
+        Next
         For Each f As String In {"Config.XML", "ConfigS.XML", "LogEvents.txt"}
             File.Delete(Path.Combine(AppPath, f))
         Next
@@ -88,10 +95,9 @@ Friend Module Fixture
 
     ''' <summary>Runs the action on the first dialog of that type that opens.</summary>
     Sub QuandOuvert(Of T As Form)(ByVal Action As Action(Of T))
-        Dim Guet As EventHandler = Nothing
         Guet = Sub()
                    For Each f As Form In Application.OpenForms
-                       If TypeOf f Is T AndAlso Not TypeOf f Is FrmMain AndAlso f.Visible Then
+                       If TypeOf f Is T AndAlso f.Modal AndAlso f.Visible Then
                            RemoveHandler Application.Idle, Guet
                            Action(DirectCast(f, T))
                            Exit For
