@@ -8,24 +8,17 @@ Public Enum LINEMEDIAMODE
 End Enum
 
 <Flags()> Public Enum LINECALLPRIVILEGE
-    LINECALLPRIVILEGE_NONE = &H1
     LINECALLPRIVILEGE_MONITOR = &H2
     LINECALLPRIVILEGE_OWNER = &H4
 End Enum
 
 Public Enum LINEEQUIPSTATE
     LINEEQUIPSTATE_MINIMUM = 1
-    LINEEQUIPSTATE_RXONLY = 2
-    LINEEQUIPSTATE_TXONLY = 3
-    LINEEQUIPSTATE_NOTXRX = 4
     LINEEQUIPSTATE_FULL = 5
 End Enum
 
 Public Class TapiException
     Inherits Exception
-    Public Sub New(ByVal message As String)
-        MyBase.New(message)
-    End Sub
 End Class
 
 ''' <summary>
@@ -98,8 +91,8 @@ Public Class Line
 End Class
 
 ''' <summary>
-''' The device capabilities buffer: dwTotalSize at offset 0, dwNeededSize at 4, dwUsedSize at 8,
-''' dwLineNameSize at 32 and dwLineNameOffset at 36, as in TAPI; the name is Unicode.
+''' The device capabilities buffer: dwTotalSize at offset 0, dwLineNameSize at 32
+''' and dwLineNameOffset at 36, as in TAPI; the name is Unicode.
 ''' </summary>
 Public Class LINEDEVCAPS
     Public Data() As Byte
@@ -128,9 +121,6 @@ Public Class NativeTapi
     ''' </summary>
     Public Shared Function lineGetDevCaps(ByVal hLineApp As IntPtr, ByVal dwDeviceID As Integer, ByVal dwAPIVersion As Integer, ByVal dwExtVersion As Integer, ByVal lpLineDevCaps() As Byte) As Integer
         Dim name() As Byte = Text.Encoding.Unicode.GetBytes(LineNames(dwDeviceID) & ChrW(0))
-        Dim needed As Integer = LINEDEVCAPS_FIXEDSIZE + name.Length
-        BitConverter.GetBytes(needed).CopyTo(lpLineDevCaps, 4)
-        BitConverter.GetBytes(needed).CopyTo(lpLineDevCaps, 8)
         BitConverter.GetBytes(name.Length).CopyTo(lpLineDevCaps, 32)
         BitConverter.GetBytes(LINEDEVCAPS_FIXEDSIZE).CopyTo(lpLineDevCaps, 36)
         name.CopyTo(lpLineDevCaps, LINEDEVCAPS_FIXEDSIZE)
