@@ -256,38 +256,38 @@ Public Class FrmConfig
 
     Private Sub RadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
         ' Charge is false while Load sets the initial selection, so only a user click switches the
-        ' profile.
-        If Charge Then
+        ' profile, and only on the button it checks, not on the one it clears.
+        If Charge AndAlso RadioButton1.Checked Then
             ChangeProfile(0)
         End If
     End Sub
 
     Private Sub RadioButton2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
-        If Charge Then
+        If Charge AndAlso RadioButton2.Checked Then
             ChangeProfile(1)
         End If
     End Sub
 
     Private Sub RadioButton3_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
-        If Charge Then
+        If Charge AndAlso RadioButton3.Checked Then
             ChangeProfile(2)
         End If
     End Sub
 
     Private Sub RadioButton4_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
-        If Charge Then
+        If Charge AndAlso RadioButton4.Checked Then
             ChangeProfile(3)
         End If
     End Sub
 
     Private Sub RadioButton5_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged
-        If Charge Then
+        If Charge AndAlso RadioButton5.Checked Then
             ChangeProfile(4)
         End If
     End Sub
 
     Private Sub RadioButton6_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton6.CheckedChanged
-        If Charge Then
+        If Charge AndAlso RadioButton6.Checked Then
             ChangeProfile(5)
         End If
     End Sub
@@ -311,7 +311,7 @@ Public Class FrmConfig
     End Sub
 
     Private Sub RadioButtonFrench_CheckedChanged_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonFrench.CheckedChanged
-        If Charge Then
+        If Charge AndAlso RadioButtonFrench.Checked Then
             ' Only this button's caption follows the language choice at once.
             ButtonAnnuleTempo.Text = "Annule Tempo"
             LangueEnCours = 0
@@ -319,7 +319,7 @@ Public Class FrmConfig
     End Sub
 
     Private Sub RadioButtonEnglish_CheckedChanged_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonEnglish.CheckedChanged
-        If Charge Then
+        If Charge AndAlso RadioButtonEnglish.Checked Then
             ButtonAnnuleTempo.Text = "Cancel Tempo"
             LangueEnCours = 1
         End If

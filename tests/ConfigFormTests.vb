@@ -81,8 +81,10 @@ Public Class ConfigFormTests
         LoadTiming()
         EventHeure(6, 1).BT = 2
         Dim Form As FrmConfig = Dialogue()
-        Form.RadioButton3.Checked = True
+        Dim Console As String = Sortie(Sub() Form.RadioButton3.Checked = True)
         Assert.Equal(2, NumProfile)
+        ' The cleared button does not switch the profile too.
+        Assert.Single(Text.RegularExpressions.Regex.Matches(Console, "cleared"))
         Assert.Equal(1, EventHeure(6, 1).Wifi)
         Assert.Equal(0, EventHeure(6, 1).BT)
         NumProfile = 0
