@@ -132,9 +132,6 @@ Module ModDessin
         If File.Exists(AppPath & "\Skins\ImDayUs.png") Then
             ImDayUs = New Bitmap(File.OpenRead(AppPath & "\Skins\ImDayUs.png"))
         End If
-        If File.Exists(AppPath & "\Skins\ImDayUs.png") Then
-            ImWiFi32Off = New Bitmap(File.OpenRead(AppPath & "\Skins\ImWifi32Off.png"))
-        End If
         'fleches
         If File.Exists(AppPath & "\Skins\ImArrowL.png") Then
             ImArrowL = New Bitmap(File.OpenRead(AppPath & "\Skins\ImArrowL.png"))

@@ -23,6 +23,16 @@ Public Class MainTests
         Assert.Equal(HeureSuivante, ProchainEvent, TimeSpan.FromSeconds(1))
         Assert.Equal(ImPhone32Off.GetPixel(0, 0), ImTableauHeure.GetPixel(EventHeure(Heure, Jour).PhoneX + 1, EventHeure(Heure, Jour).PhoneY + 1))
         Form.Dispose()
+        ' A skin folder without the Wi-Fi off icon still loads the other skins.
+        Dim Icone As String = IO.Path.Combine(AppPath, "Skins", "ImWifi32Off.png")
+        IO.File.Move(Icone, Icone & ".bak")
+        Try
+            ImConfig = Nothing
+            LoadImageFiles()
+            Assert.NotNull(ImConfig)
+        Finally
+            IO.File.Move(Icone & ".bak", Icone)
+        End Try
     End Sub
 
     <Fact>
