@@ -140,6 +140,7 @@ Public Class FrmMain
         Dim BrushTheme As New SolidBrush(Color.Black)
         Dim TailleTheme As SizeF = GFXMain.MeasureString(NomProfile(NumProfile), FontTheme)
         GFXMain.DrawString(NomProfile(NumProfile), FontTheme, BrushTheme, Screen.PrimaryScreen.WorkingArea.Width / 2 - TailleTheme.Width / 2, HautPage - (TailleTheme.Height + 3))
+        FontTheme.Dispose() : BrushTheme.Dispose()
 
         GFXMain.DrawImage(ImArrowL, 5, Im0.Height + 10)
         GFXMain.DrawImage(ImArrowR, Screen.PrimaryScreen.WorkingArea.Width - (ImArrowR.Width + 5), Im0.Height + 10)
@@ -153,6 +154,7 @@ Public Class FrmMain
         Dim DrawBrushWhite As New SolidBrush(Color.White)
         ' The white square clears the previous state icons before the four quadrants are redrawn.
         GFXMain.FillRectangle(DrawBrushWhite, 5, 5, ImPhone32.Width, ImPhone32.Height)
+        DrawBrushWhite.Dispose()
 
         ' The icons form a 2x2 block offset by half an icon: phone top-left, Bluetooth top-right,
         ' Wi-Fi bottom-left, ringer bottom-right.
@@ -344,8 +346,8 @@ Public Class FrmMain
             End If
         End If
 
-        ' A drag of SensTouch moves or more never edits a cell.
-        If CountMove >= SensTouch Then Exit Sub
+        ' A drag of SensTouch moves or more, or a tap on the top band, never edits a cell.
+        If CountMove >= SensTouch Or e.Y < HautPage Then Exit Sub
         Dim PosX As Integer = e.X
         ' Converts the screen Y into grid-image coordinates: the slice top (Height - PosY) plus
         ' the distance below the top band.

@@ -180,7 +180,10 @@ Public Class MainTests
         WirelessTimeActif = True
         PhoneALHeureSuivante()
         Dim Form As FrmMain = Ouvre()
+        ' The clock lies over the Bluetooth column: its tap edits no hidden hour above the grid.
+        Champ(Form, "PosY", ImTableauHeure.Height - EventHeure(5, Jour).BTY - Champ(Form, "HautPage") + 10)
         Dim Texte As String = Message(Form)
+        Assert.Equal(0, EventHeure(5, Jour).BT)
         Assert.Contains("Prochain Evénement:" & RetourLigne & HeureSuivante.ToLongTimeString & RetourLigne & HeureSuivante.ToLongDateString, Texte)
         Assert.StartsWith(Version, Texte)
         Form.Dispose()
