@@ -8,6 +8,7 @@ Partial Class FrmConfig
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
+        If disposing Then GFXConfig.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 

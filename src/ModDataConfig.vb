@@ -128,7 +128,7 @@ Module ModDataConfig
                 End If
             Case "System.Int64"
                 If RetrouveConfig(Nom) <> "" Then
-                    Variable = CInt(RetrouveConfig(Nom))
+                    Variable = CLng(RetrouveConfig(Nom))
                 Else
                     ModifConfig(Nom, Variable.ToString())
                 End If

@@ -16,14 +16,18 @@ Module ModGestionEvents
     Public ProchainEvent As Date
     ''' <summary>
     ''' A value of 0 puts the radio in its minimum state; any other value restores full power. TAPI
-    ''' is opened and shut on every call, and exceptions are swallowed.
+    ''' is opened and shut on every call, even when the state change fails, and exceptions are
+    ''' swallowed.
     ''' </summary>
     Public Sub ActivePhone(ByVal Valeur As Integer)
         Try
             If CompatiblePhone Then
                 InitFlightMode()
-                ActivateFlightMode(Valeur = 0)
-                CloseFlightMode()
+                Try
+                    ActivateFlightMode(Valeur = 0)
+                Finally
+                    CloseFlightMode()
+                End Try
                 Application.DoEvents()
             End If
         Catch ex As Exception

@@ -43,8 +43,8 @@ Module ModRingVibrate
         Private szPathNameNative As String
         Public Property szPathName() As String
             Get
-                ' Keeps the text up to the first NUL of the fixed-size buffer.
-                Return szPathNameNative.Substring(0, szPathNameNative.IndexOf(ChrW(0)))
+                ' Keeps the text up to the first NUL of the buffer, or all of it when there is none.
+                Return (szPathNameNative & ChrW(0)).Split(ChrW(0))(0)
             End Get
             Set(ByVal value As String)
                 szPathNameNative = value
@@ -55,7 +55,7 @@ Module ModRingVibrate
         Private szDisplayNameNative As String
         Public Property szDisplayName() As String
             Get
-                Return szDisplayNameNative.Substring(0, szDisplayNameNative.IndexOf(ChrW(0)))
+                Return (szDisplayNameNative & ChrW(0)).Split(ChrW(0))(0)
             End Get
             Set(ByVal value As String)
                 szDisplayNameNative = value
