@@ -44,7 +44,7 @@ Module ModRingVibrate
         Public Property szPathName() As String
             Get
                 ' Keeps the text up to the first NUL of the buffer, or all of it when there is none.
-                Return (szPathNameNative & ChrW(0)).Split(ChrW(0))(0)
+                Return Split(szPathNameNative, ChrW(0))(0)
             End Get
             Set(ByVal value As String)
                 szPathNameNative = value
@@ -55,7 +55,7 @@ Module ModRingVibrate
         Private szDisplayNameNative As String
         Public Property szDisplayName() As String
             Get
-                Return (szDisplayNameNative & ChrW(0)).Split(ChrW(0))(0)
+                Return Split(szDisplayNameNative, ChrW(0))(0)
             End Get
             Set(ByVal value As String)
                 szDisplayNameNative = value
