@@ -198,49 +198,49 @@ Module ModDessin
             ImHeure.Dispose()
         End If
         ImHeure = New Bitmap(LargeurImage, HauteurImage)
-        Dim ImGraphYr As System.Drawing.Graphics
-        ImGraphYr = Graphics.FromImage(ImHeure)
+        Dim ImGraph As System.Drawing.Graphics
+        ImGraph = Graphics.FromImage(ImHeure)
         DrawBrush.Color = Color.White
-        ImGraphYr.FillRectangle(DrawBrush, 0, 0, ImHeure.Width, ImHeure.Height)
+        ImGraph.FillRectangle(DrawBrush, 0, 0, ImHeure.Width, ImHeure.Height)
         Dim PosX As Integer = 0
         For i As Integer = 1 To Heure.Length
             Select Case Mid$(Heure, i, 1)
                 Case "0"
-                    DrawImageT(ImGraphYr, Im0, PosX, 1, 1)
+                    DrawImageT(ImGraph, Im0, PosX, 1, 1)
                     PosX = PosX + Im0.Width
                 Case "1"
-                    DrawImageT(ImGraphYr, Im1, PosX, 1, 1)
+                    DrawImageT(ImGraph, Im1, PosX, 1, 1)
                     PosX = PosX + Im1.Width
                 Case "2"
-                    DrawImageT(ImGraphYr, Im2, PosX, 1, 1)
+                    DrawImageT(ImGraph, Im2, PosX, 1, 1)
                     PosX = PosX + Im2.Width
                 Case "3"
-                    DrawImageT(ImGraphYr, Im3, PosX, 1, 1)
+                    DrawImageT(ImGraph, Im3, PosX, 1, 1)
                     PosX = PosX + Im3.Width
                 Case "4"
-                    DrawImageT(ImGraphYr, Im4, PosX, 1, 1)
+                    DrawImageT(ImGraph, Im4, PosX, 1, 1)
                     PosX = PosX + Im4.Width
                 Case "5"
-                    DrawImageT(ImGraphYr, Im5, PosX, 1, 1)
+                    DrawImageT(ImGraph, Im5, PosX, 1, 1)
                     PosX = PosX + Im5.Width
                 Case "6"
-                    DrawImageT(ImGraphYr, Im6, PosX, 1, 1)
+                    DrawImageT(ImGraph, Im6, PosX, 1, 1)
                     PosX = PosX + Im6.Width
                 Case "7"
-                    DrawImageT(ImGraphYr, Im7, PosX, 1, 1)
+                    DrawImageT(ImGraph, Im7, PosX, 1, 1)
                     PosX = PosX + Im7.Width
                 Case "8"
-                    DrawImageT(ImGraphYr, Im8, PosX, 1, 1)
+                    DrawImageT(ImGraph, Im8, PosX, 1, 1)
                     PosX = PosX + Im8.Width
                 Case "9"
-                    DrawImageT(ImGraphYr, Im9, PosX, 1, 1)
+                    DrawImageT(ImGraph, Im9, PosX, 1, 1)
                     PosX = PosX + Im9.Width
                 Case Else
-                    DrawImageT(ImGraphYr, ImH, PosX, 1, 1)
+                    DrawImageT(ImGraph, ImH, PosX, 1, 1)
                     PosX = PosX + ImH.Width
             End Select
         Next i
-        ImGraphYr.Dispose()
+        ImGraph.Dispose()
     End Sub
     ''' <summary>
     ''' Draws the 24 hourly rows for JourEnCours. Each icon's drawn position is stored back into
@@ -331,10 +331,10 @@ Module ModDessin
     End Sub
     ''' <summary>
     ''' Returns a shared bitmap that the next call disposes, so the caller must draw it before
-    ''' calling again. Top is used as the source x and Left as the source y, and ImageJour passes
-    ''' its arguments in that order.
+    ''' calling again. It holds the Width by Height part of ImImage whose top-left corner is at
+    ''' (Left, Top).
     ''' </summary>
-    Public Function CoupeImage(ByVal ImImage As Image, ByVal Top As Integer, ByVal Left As Integer, ByVal Width As Integer, ByVal Height As Integer) As Image
+    Public Function CoupeImage(ByVal ImImage As Image, ByVal Left As Integer, ByVal Top As Integer, ByVal Width As Integer, ByVal Height As Integer) As Image
         If ImCoupeImage IsNot Nothing Then
             ImCoupeImage.Dispose()
         End If
@@ -347,8 +347,8 @@ Module ModDessin
         Rect1.Width = Width
         Rect1.Height = Height
         Dim Rect2 As New Rectangle
-        Rect2.X = Top
-        Rect2.Y = Left
+        Rect2.X = Left
+        Rect2.Y = Top
         Rect2.Width = Width
         Rect2.Height = Height
         Try

@@ -112,7 +112,7 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Sub CoupeImageTakesTopAsXAndLeftAsY()
+    Sub CoupeImageCopiesThePartAtLeftAndTop()
         Dim Image As New Bitmap(50, 50)
         Image.SetPixel(5, 7, Color.Red)
         Dim Coupe As Bitmap = CoupeImage(Image, 5, 7, 10, 10)
