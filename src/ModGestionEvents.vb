@@ -109,13 +109,13 @@ Module ModGestionEvents
             Dim SearchDay As Integer = EventsDay
             Dim SearchHeure As Integer = EventsHour
             Dim SearchDayNew As Integer = SearchDay
-            Dim SearchHeuteNew As Integer = SearchHeure
+            Dim SearchHeureNew As Integer = SearchHeure
             Dim GoodEventBusy As Boolean
             Dim EventToDay As Integer
             Do
-                SearchHeuteNew += 1
-                If SearchHeuteNew > 23 Then
-                    SearchHeuteNew = 0
+                SearchHeureNew += 1
+                If SearchHeureNew > 23 Then
+                    SearchHeureNew = 0
                     SearchDayNew += 1
                     If SearchDayNew > 6 Then
                         SearchDayNew = 0
@@ -131,7 +131,7 @@ Module ModGestionEvents
                     AddFichierTexte(AppPath & "\LogEvents.txt", Now.ToShortDateString & " " & Now.ToShortTimeString & ":Annulation Events" & RetourLigne)
                     Exit Do
                 End If
-                GoodEventBusy = (EventHeure(SearchHeuteNew, SearchDayNew).Phone <> EventsPhone) Or (EventHeure(SearchHeuteNew, SearchDayNew).BT <> EventsBT) Or (EventHeure(SearchHeuteNew, SearchDayNew).Wifi <> EventsWifi) Or (EventHeure(SearchHeuteNew, SearchDayNew).Sonnerie <> EventsSound)
+                GoodEventBusy = (EventHeure(SearchHeureNew, SearchDayNew).Phone <> EventsPhone) Or (EventHeure(SearchHeureNew, SearchDayNew).BT <> EventsBT) Or (EventHeure(SearchHeureNew, SearchDayNew).Wifi <> EventsWifi) Or (EventHeure(SearchHeureNew, SearchDayNew).Sonnerie <> EventsSound)
 
                 If GoodEventBusy Then
                     Dim NextTime As DateTime = Nothing
@@ -143,7 +143,7 @@ Module ModGestionEvents
                     DateToDay = DateToDay.AddSeconds(-DateToDay.Second)
                     DateToDay = DateToDay.AddMinutes(-DateToDay.Minute)
                     DateToDay = DateToDay.AddHours(-DateToDay.Hour)
-                    DateToDay = DateToDay.AddHours(SearchHeuteNew)
+                    DateToDay = DateToDay.AddHours(SearchHeureNew)
                     If DateToDay < Now Then
                         DateToDay = DateToDay.AddDays(1)
                     End If
@@ -160,7 +160,7 @@ Module ModGestionEvents
                     Else
                         MsgBox("Problème pour la prochaine prog")
                     End If
-                    Return (SearchHeuteNew)
+                    Return SearchHeureNew
                 End If
             Loop
         Else
