@@ -6,11 +6,8 @@ Module ModCompatibleWireless
     ''' Only ever sets flags to True, so calling it again can add support but never clear a flag.
     ''' </summary>
     Public Sub TestCompatibleWireless()
-        Dim HKEY_LOCAL_MACHINE As String = "HKEY_LOCAL_MACHINE"
         Dim CurrentLocation As String = "System\CurrentControlSet\Control\Power\State"
-        Dim txt As String = ""
         Dim Valeurs As String
-        Dim KeyLoc As String = HKEY_LOCAL_MACHINE & "\" & CurrentLocation
         Dim Cle As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(CurrentLocation, True)
         Dim strings() As String = Cle.GetValueNames()
         For Each Valeurs In strings

@@ -45,7 +45,7 @@ Module ModDataConfig
         If ConfigChargee = False Then ChargerConfig()
         Dim Rw() As Data.DataRow
         Dim Filtre As String
-        Dim SerialEnCours As New Data.DataTable
+        Dim SerialEnCours As Data.DataTable
 
         Filtre = "Nom = " & "'" & Nom & "'"
         SerialEnCours = LesData.Tables(FileSTR)
@@ -72,7 +72,7 @@ Module ModDataConfig
         If ConfigChargee = False Then ChargerConfig()
         Dim Rw() As Data.DataRow
         Dim Filtre As String
-        Dim SerialEnCours As New Data.DataTable
+        Dim SerialEnCours As Data.DataTable
         RetrouveConfig = ""
         Filtre = "Nom = " & "'" & Nom & "'"
         SerialEnCours = LesData.Tables(FileSTR)

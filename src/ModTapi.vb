@@ -46,9 +46,9 @@ Module ModTapi
                 caps.Load()
 
                 If (caps.LineName = "Cellular Line") Then
-                    line = TapiObj.CreateLine(i, CType(LINEMEDIAMODE.LINEMEDIAMODE_INTERACTIVEVOICE, LINEMEDIAMODE), _
-                      CType(LINECALLPRIVILEGE.LINECALLPRIVILEGE_MONITOR, LINECALLPRIVILEGE) Or _
-                      CType(LINECALLPRIVILEGE.LINECALLPRIVILEGE_OWNER, LINECALLPRIVILEGE))
+                    line = TapiObj.CreateLine(i, LINEMEDIAMODE.LINEMEDIAMODE_INTERACTIVEVOICE, _
+                      LINECALLPRIVILEGE.LINECALLPRIVILEGE_MONITOR Or _
+                      LINECALLPRIVILEGE.LINECALLPRIVILEGE_OWNER)
                     FindCellularLine = line
                     Exit For
                 End If

@@ -47,16 +47,13 @@ Module ModWless
     ''' </summary>
     Public Function RecupClefWiFi(ByVal Active As Boolean) As String
         Dim strGUID As String = "{98C5250D-C29A-4985-AE5F-AFE5367E5006}"
-        Dim strKeyPath As String
         Dim RegObj As RegistryKey
         Dim szNames() As String ' Array of value names
         Dim sz As String ' To step through the array
-        Dim hive As String = "HKEY_LOCAL_MACHINE"
         Dim key As String = "System\CurrentControlSet\Control\Power\State"
 
         RecupClefWiFi = ""
 
-        strKeyPath = hive & "\" & key
         RegObj = Registry.LocalMachine.OpenSubKey(key, True)
         szNames = RegObj.GetValueNames
         For Each sz In szNames
