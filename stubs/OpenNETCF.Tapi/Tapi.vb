@@ -1,7 +1,7 @@
 ' Stand-in for OpenNETCF.Tapi, the phone's telephony (TAPI) wrapper, which no registry serves.
 ' It holds only what ModTapi calls. The device has a few line devices, one of them the
-' "Cellular Line"; each line keeps its equipment state (flight mode or radio on), and each call
-' that changes the device writes one line to the console.
+' "Cellular Line"; each call that changes the device (flight mode or radio on, registration)
+' writes one line to the console.
 
 Public Enum LINEMEDIAMODE
     LINEMEDIAMODE_INTERACTIVEVOICE = &H4
@@ -22,13 +22,11 @@ Public Class TapiException
 End Class
 
 ''' <summary>
-''' The device's line devices and the state of each, shared by every Tapi session.
+''' The device's line devices and the open lines, shared by every Tapi session.
 ''' </summary>
 Friend Module Device
     Friend ReadOnly LineNames() As String = {"Hayes Compatible on COM1:", "Cellular Line", "IrDA Line"}
-    Friend ReadOnly EquipState() As Integer = {0, LINEEQUIPSTATE.LINEEQUIPSTATE_FULL, 0}
     Friend ReadOnly OpenLines As New Dictionary(Of IntPtr, Integer)
-    Friend ReadOnly RegisterMode() As Integer = {0, 0, 0}
     Friend NextHandle As Integer = &H1000
 End Module
 
@@ -133,13 +131,11 @@ End Class
 ''' </summary>
 Public Class CellTSP
     Public Shared Function lineSetEquipmentState(ByVal hLine As IntPtr, ByVal dwState As Integer) As Integer
-        EquipState(OpenLines(hLine)) = dwState
         Console.WriteLine("TAPI: " & LineNames(OpenLines(hLine)) & " equipment state " & CType(dwState, LINEEQUIPSTATE).ToString())
         Return 0
     End Function
 
     Public Shared Function lineRegister(ByVal hLine As IntPtr, ByVal dwRegisterMode As Integer, ByVal lpszOperator As String, ByVal dwOperatorFormat As Integer) As Integer
-        RegisterMode(OpenLines(hLine)) = dwRegisterMode
         Console.WriteLine("TAPI: " & LineNames(OpenLines(hLine)) & " registers, mode " & dwRegisterMode & If(lpszOperator Is Nothing, "", " on " & lpszOperator))
         Return 0
     End Function
